@@ -1,0 +1,219 @@
+Imports System.IO
+Imports System.Threading
+
+Public Class FrConfig
+
+    Sub FoundEmp()
+        Dim Cont As String = ""
+        Dim RutaFichero As String = ""
+        Dim Recorde As String = ""
+        Dim IContador As Integer = 0
+        Dim Encontrada As Boolean = False
+
+        ListEmP.Items.Clear()
+
+        ' Company files are named total01.gnt to total99.gnt. The code shown in the list is the
+        ' same two-digit number.
+        For IContador = 1 To 99
+            Cont = Trim(Format(IContador, "00"))
+            RutaFichero = ClFolderEmp.Text & "\" & "total" & Cont & ".gnt"
+            If Dir(RutaFichero, FileAttribute.Archive) <> "" Then
+                Dim sr As StreamReader
+                sr = New StreamReader(RutaFichero)
+                Recorde = Mid(sr.ReadLine, 1, 40)
+                ListEmP.Items.Add(Cont & "  " & Trim(Recorde))
+                Encontrada = True
+            End If
+        Next
+        If Encontrada Then
+            ' The default destination ("ldroid" under the company folder) is filled in only when
+            ' the destination box is blank, so a path the user typed is kept.
+            If Trim(ClFolder.Text) < " " Then
+                ClFolder.Text = ClFolderEmp.Text & "\" & "ldroid"
+            End If
+        End If
+    End Sub
+    Sub R_SaveConfig()
+
+        Dim ModIni As New cIniArray
+        Dim ClEmpresas As String = ""
+        Dim Cldias As String = ""
+        Dim ClPvPa As String = ""
+        Dim ClPvPHist As String = ""
+        Dim ClDatosATraspasar As String
+        Dim CadFiltros As String
+
+        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "FolderSend", ClFolder.Text)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Automatic", Ch_Auto.CheckState)
+
+        If Ch_dia1.CheckState = 1 Then Cldias = Cldias & "1"
+        If Ch_Dia2.CheckState = 1 Then Cldias = Cldias & "2"
+        If Ch_Dia3.CheckState = 1 Then Cldias = Cldias & "3"
+        If Ch_Dia4.CheckState = 1 Then Cldias = Cldias & "4"
+        If Ch_Dia5.CheckState = 1 Then Cldias = Cldias & "5"
+        If Ch_Dia6.CheckState = 1 Then Cldias = Cldias & "6"
+        If Ch_Dia7.CheckState = 1 Then Cldias = Cldias & "7"
+        If Ch_Dia8.CheckState = 1 Then Cldias = Cldias & "8"
+        ClPvPa = ""
+
+        For IContador = 0 To List_PvP.CheckedItems.Count - 1
+            ' Saves the last two characters of each checked price item, each followed by a dot,
+            ' e.g. "01.03.".
+            ClPvPa = ClPvPa & List_PvP.CheckedItems.Item(IContador).ToString.Substring((Len(List_PvP.CheckedItems.Item(IContador).ToString)) - 2) & "."
+        Next
+        ' Only the first checked history item is saved. If none is checked, the first item in the
+        ' list is used.
+        For Icont = 0 To List_Historicos.Items.Count - 1
+            If List_Historicos.GetItemChecked(Icont) Then
+                ClPvPHist = List_Historicos.Items(Icont).ToString
+                Exit For
+            End If
+        Next
+        If Trim(ClPvPHist) = Nothing Then
+            ClPvPHist = List_Historicos.Items.Item(0)
+        End If
+        ' From here to "On Error GoTo 0", a failing write or selection check is skipped and the
+        ' remaining keys are still written.
+        On Error Resume Next
+
+        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "AutoDayWeek", Cldias)
+
+        If LTiempos.SelectedIndex > 0 Then
+            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Timer", LTiempos.SelectedItem.ToString)
+        End If
+        If LTipoTiempos.SelectedItem > 0 Then
+            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "TypeTimer", LTipoTiempos.SelectedItem.ToString)
+        End If
+        If LDHora.SelectedItem > 0 Then
+            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "TimeBegin", LDHora.SelectedItem.ToString)
+        End If
+        If LHhora.SelectedItem > 0 Then
+            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "TimeEnd", LHhora.SelectedItem.ToString)
+        End If
+
+        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "PvPToSend", ClPvPa)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "MovingHistory", ClPvPHist)
+
+        On Error GoTo 0
+
+        For IContador = 0 To ListDatosATraspasar.Items.Count - 1
+            ' Saves the positions of the checked items, e.g. items 0 and 2 give "02".
+            If ListDatosATraspasar.GetItemChecked(IContador) Then ClDatosATraspasar = ClDatosATraspasar + Trim(IContador)
+        Next
+        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "DatosTraspasos", ClDatosATraspasar)
+
+        CadFiltros = ClFiltrosEspeciales.Text
+        ' Line breaks become "|||" so the multi-line filter text fits in one INI value. Whatever
+        ' reads FiltrosEspeciales must split on "|||".
+        CadFiltros = Replace(CadFiltros, vbNewLine, "|||")
+        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "FiltrosEspeciales", CadFiltros)
+
+        direcDroid = ClFolderEmp.Text
+        Direc = ClFolderEmp.Text
+
+        For Each item In ListEmP.SelectedItems
+            ' Each company entry starts with its two-digit code (e.g. "07  NAME"), so the first
+            ' two characters are that code. The result has a leading dot, e.g. ".01.07".
+            ClEmpresas = ClEmpresas & "." & Mid(item.ToString, 1, 2)
+        Next
+
+        ' The keys above are already saved even when no company is selected. Only Company, Folder
+        ' Company and the table copy depend on a selection.
+        If Trim(ClEmpresas) = "" Then
+            MsgBox("No puede configurar este proceso sin seleccionar una empresa con la que hará los traspasos a Zalterio Droid", MsgBoxStyle.Information)
+        Else
+            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Company", ClEmpresas)
+            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Folder Company", ClFolderEmp.Text)
+            ModuloEXE_operation = "0"
+            R_CopiaTablayDatDrEnl()
+        End If
+    End Sub
+
+    Sub R_CopiaTablayDatDrEnl()
+        Dim DirTableS As String
+        DirTableS = Directory.GetCurrentDirectory() & "\" & "tables"
+
+        ' Copies only if the company folder exists. Each table is taken from "tables" under the
+        ' current working directory, and a missing one is skipped.
+        If Dir(Direc, FileAttribute.Directory) <> "" Then
+
+            If Dir(DirTableS & "\list.dat", FileAttribute.Archive) <> "" Then FileCopy(DirTableS & "\list.dat", Direc & "\list.dat")
+            If Dir(DirTableS & "\drenl.nsa", FileAttribute.Archive) <> "" Then FileCopy(DirTableS & "\drenl.nsa", Direc & "\drenl.nsa")
+        End If
+    End Sub
+    Sub ConfiguraListas()
+        Dim Contador As Integer
+        LTiempos.Items.Clear()
+
+        ' LTiempos gets 01 to 59. The hour lists get 00:00 to 23:00.
+        For Contador = 1 To 59
+            LTiempos.Items.Add(Format(Contador, "00"))
+
+            If Contador < 25 Then
+                LDHora.Items.Add(Format(Contador - 1, "00") & ":00 Horas")
+                LHhora.Items.Add(Format(Contador - 1, "00") & ":00 Horas")
+            End If
+        Next
+
+    End Sub
+
+    Private Sub Ch_Auto_CheckedChanged(sender As Object, e As EventArgs) Handles Ch_Auto.CheckedChanged
+        If Ch_Auto.CheckState = 1 Then
+            FrDias.Visible = True
+        Else
+            FrDias.Visible = False
+        End If
+    End Sub
+
+    Private Sub botFoldEmp_Click(sender As Object, e As EventArgs) Handles botFoldEmp.Click
+        Dim ehproceso As New FolderBrowserDialog
+        ehproceso.ShowDialog()
+        ClFolderEmp.Text = ehproceso.SelectedPath
+        Call FoundEmp()
+    End Sub
+    Private Sub FrConfig_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        configuracion_GEneral()
+    End Sub
+    ''' <summary>
+    ''' Escape reaches the form from any control because KeyPreview is set.
+    ''' </summary>
+    Private Sub FrConfig_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
+        Select Case e.KeyChar
+            Case ChrW(Keys.Escape)
+                Me.Close()
+        End Select
+    End Sub
+    Private Sub ClFolderEmp_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ClFolderEmp.KeyPress
+        If e.KeyChar = ChrW(Keys.Enter) Then FoundEmp()
+    End Sub
+
+    Private Sub Ch_WEb_CheckedChanged(sender As Object, e As EventArgs)
+
+    End Sub
+
+    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+        Dim dialogo As New FolderBrowserDialog
+        dialogo.ShowDialog()
+        ClFolder.Text = dialogo.SelectedPath
+    End Sub
+
+    ''' <summary>
+    ''' The form closes even when saving stopped for lack of a selected company.
+    ''' </summary>
+    Private Sub Aceptar_Click_1(sender As Object, e As EventArgs) Handles Aceptar.Click
+        R_SaveConfig()
+        Me.Close()
+    End Sub
+
+    Private Sub CanCelar_Click(sender As Object, e As EventArgs) Handles CanCelar.Click
+        Me.Close()
+    End Sub
+
+    Private Sub List_PvP_SelectedIndexChanged(sender As Object, e As EventArgs) Handles List_PvP.SelectedIndexChanged
+
+    End Sub
+
+    Private Sub ClFolderEmp_Enter(sender As Object, e As EventArgs) Handles ClFolderEmp.Enter
+
+    End Sub
+End Class
