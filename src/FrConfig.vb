@@ -157,6 +157,56 @@ Public Class FrConfig
 
     End Sub
 
+    ''' <summary>
+    ''' Fills the lists and shows what LKdroid.ini in the located company folder holds.
+    ''' </summary>
+    Sub configuracion_GEneral()
+        Dim INI As New cIniArray
+        Dim Fichero As String = Direc & "\LKdroid.ini"
+
+        ConfiguraListas()
+        For Contador = 1 To 10
+            List_PvP.Items.Add("PVP " & Format(Contador, "00"))
+        Next
+        List_Historicos.Items.AddRange(New Object() {"Siempre", "Nunca", "1 Meses", "3 Meses", "6 Meses", "12 Meses"})
+        ListDatosATraspasar.Items.AddRange(New Object() {"Cobros pendientes", "Facturas"})
+
+        ClFolderEmp.Text = INI.LeeINI(Fichero, "Droid", "Folder Company", "")
+        ClFolder.Text = INI.LeeINI(Fichero, "Droid", "FolderSend", "")
+        Ch_Auto.Checked = Val(INI.LeeINI(Fichero, "Droid", "Automatic", "")) = 1
+
+        Dim Dias As String = INI.LeeINI(Fichero, "Droid", "AutoDayWeek", "")
+        Dim CasillasDias = New CheckBox() {Ch_dia1, Ch_Dia2, Ch_Dia3, Ch_Dia4, Ch_Dia5, Ch_Dia6, Ch_Dia7, Ch_Dia8}
+        For Contador = 0 To 7
+            CasillasDias(Contador).Checked = InStr(Dias, Trim(Contador + 1)) > 0
+        Next
+
+        LTiempos.SelectedIndex = LTiempos.Items.IndexOf(INI.LeeINI(Fichero, "Droid", "Timer", ""))
+        LTipoTiempos.SelectedIndex = LTipoTiempos.Items.IndexOf(INI.LeeINI(Fichero, "Droid", "TypeTimer", ""))
+        LDHora.SelectedIndex = LDHora.Items.IndexOf(INI.LeeINI(Fichero, "Droid", "TimeBegin", ""))
+        LHhora.SelectedIndex = LHhora.Items.IndexOf(INI.LeeINI(Fichero, "Droid", "TimeEnd", ""))
+
+        Dim Precios As String = INI.LeeINI(Fichero, "Droid", "PvPToSend", "")
+        For Contador = 0 To List_PvP.Items.Count - 1
+            List_PvP.SetItemChecked(Contador, InStr(Precios, Microsoft.VisualBasic.Right(List_PvP.Items(Contador).ToString, 2) & ".") > 0)
+        Next
+        Dim Historico As String = INI.LeeINI(Fichero, "Droid", "MovingHistory", "")
+        For Contador = 0 To List_Historicos.Items.Count - 1
+            List_Historicos.SetItemChecked(Contador, List_Historicos.Items(Contador).ToString = Historico)
+        Next
+        Dim Datos As String = INI.LeeINI(Fichero, "Droid", "DatosTraspasos", "")
+        For Contador = 0 To ListDatosATraspasar.Items.Count - 1
+            ListDatosATraspasar.SetItemChecked(Contador, InStr(Datos, Trim(Contador)) > 0)
+        Next
+        ClFiltrosEspeciales.Text = Replace(INI.LeeINI(Fichero, "Droid", "FiltrosEspeciales", ""), "|||", vbNewLine)
+
+        If Trim(ClFolderEmp.Text) > " " Then FoundEmp()
+        Dim Empresas As String = INI.LeeINI(Fichero, "Droid", "Company", "")
+        For Contador = 0 To ListEmP.Items.Count - 1
+            ListEmP.SetSelected(Contador, InStr(Empresas, "." & Mid(ListEmP.Items(Contador).ToString, 1, 2)) > 0)
+        Next
+    End Sub
+
     Private Sub Ch_Auto_CheckedChanged(sender As Object, e As EventArgs) Handles Ch_Auto.CheckedChanged
         If Ch_Auto.CheckState = 1 Then
             FrDias.Visible = True

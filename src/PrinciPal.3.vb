@@ -655,8 +655,52 @@ Partial Public Class PrinciPal
     End Sub
 
 
-    Sub ModifSql()
+    ''' <summary>
+    ''' Applies each configured company's change log (drenl<NN>) to the database built before in
+    ''' FolderSend. True when at least one entry was applied.
+    ''' </summary>
+    Function X_EjecutaModif() As Boolean
+        Dim INI As New cIniArray
+        Dim Cambios As New NSNFileControL.NSFile
+        Dim Fichero As String
+        Dim yerxOs As String = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "")
 
+        X_EjecutaModif = False
+        EmpTrs = Split(INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Company", ""), ".")
+        For Each Empresa In EmpTrs
+            Dim BaseDatos As String = yerxOs & "\" & Z_Droid.NumberReg & "_" & Empresa
+            If Val(Empresa) > 0 AndAlso Dir(Z_Droid.Direc & "\drenl" & Empresa & ".nsd", vbArchive) <> "" AndAlso Dir(BaseDatos, vbArchive) <> "" Then
+                cnSQL.ConnectionString = "Data Source=" & BaseDatos & ";Version=3;"
+                cnSQL.Open()
+                Cambios.OpenFile(Z_Droid.Direc & "\drenl" & Empresa, Z_Droid.Direc)
+                Do While Not Cambios.Eof
+                    Fichero = LCase(Trim(Cambios.Fields("fichero")))
+                    Select Case Fichero
+                        Case "ges10" : X_Addcli(Empresa, Trim(Cambios.Fields("codigo")))
+                        Case "artic" : X_AddArtic(Empresa, Trim(Cambios.Fields("codigo")))
+                        Case "apunt" : X_AddApunte(Empresa, Trim(Cambios.Fields("codigo")))
+                    End Select
+                    X_EjecutaModif = X_EjecutaModif Or {"ges10", "artic", "apunt"}.Contains(Fichero)
+                    Cambios.MoveNext()
+                Loop
+                Cambios.CloseDB()
+                cnSQL.Close()
+            End If
+        Next
+    End Function
+
+    ''' <summary>
+    ''' Removes each configured company's change log, whose changes the databases on the server
+    ''' now hold, so that the next run does not send them again.
+    ''' </summary>
+    Sub ModifSql()
+        Dim INI As New cIniArray
+
+        For Each Empresa In Split(INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Company", ""), ".")
+            If Val(Empresa) > 0 AndAlso Dir(Z_Droid.Direc & "\drenl" & Empresa & ".nsd", vbArchive) <> "" Then
+                Kill(Z_Droid.Direc & "\drenl" & Empresa & ".nsd")
+            End If
+        Next
     End Sub
 
     ''' <summary>
