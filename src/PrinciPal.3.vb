@@ -194,6 +194,7 @@ Partial Public Class PrinciPal
 
                 Z_Droid.Direc = FolderEmp
                 Z_Droid.Comun = EmpTrs(I)
+                ComunSQL = EmpTrs(I)
 
                 ' TraspasarFTP and CargaFicheroFTP rebuild this same file name, so all three must
                 ' stay in step.
@@ -418,6 +419,7 @@ Partial Public Class PrinciPal
                 Z_Droid.THeEnd = 0
 
                 Z_Droid.Comun = EmpTrs(I)
+                ComunSQL = EmpTrs(I)
 
                 Z_Droid.PaTH = yerxOs & "\" & Z_Droid.NumberReg & "_" & ComunSQL
                 CommandStringQLite = "Data Source=" & Z_Droid.PaTH & ";Version=3;"

@@ -17,6 +17,7 @@ Partial Public Class PrinciPal
     Friend WithEvents Barra As System.Windows.Forms.ProgressBar
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Aceptar As System.Windows.Forms.Button
+    Friend WithEvents Aceptar_SoloPedidos As System.Windows.Forms.Button
     Friend WithEvents BotConfig As System.Windows.Forms.Button
     Friend WithEvents BotSalir As System.Windows.Forms.Button
     Friend WithEvents ClockTimer As System.Windows.Forms.Timer

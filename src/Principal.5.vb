@@ -133,7 +133,7 @@ Partial Public Class PrinciPal
 
 #Region "SubSincronizar"
 
-    Private Sub Aceptar_SoloPedidos_Click(sender As Object, e As EventArgs)
+    Private Sub Aceptar_SoloPedidos_Click(sender As Object, e As EventArgs) Handles Aceptar_SoloPedidos.Click
 
         ' The clock timer is off during the transfer and back on after it; if R_EjecutaTraspaso
         ' throws, it stays off and the image stays shown.
@@ -408,6 +408,7 @@ Partial Public Class PrinciPal
         Me.Barra = New System.Windows.Forms.ProgressBar()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Aceptar = New System.Windows.Forms.Button()
+        Me.Aceptar_SoloPedidos = New System.Windows.Forms.Button()
         Me.BotConfig = New System.Windows.Forms.Button()
         Me.BotSalir = New System.Windows.Forms.Button()
         Me.ClockTimer = New System.Windows.Forms.Timer(Me.components)
@@ -478,6 +479,23 @@ Partial Public Class PrinciPal
         Me.Aceptar.Text = "Sincronizar"
         Me.Aceptar.TextAlign = System.Drawing.ContentAlignment.TopLeft
         Me.Aceptar.UseVisualStyleBackColor = False
+        '
+        'Aceptar_SoloPedidos
+        '
+        Me.Aceptar_SoloPedidos.BackColor = System.Drawing.Color.White
+        Me.Aceptar_SoloPedidos.FlatAppearance.BorderColor = System.Drawing.Color.White
+        Me.Aceptar_SoloPedidos.FlatAppearance.BorderSize = 0
+        Me.Aceptar_SoloPedidos.FlatAppearance.MouseDownBackColor = System.Drawing.Color.Transparent
+        Me.Aceptar_SoloPedidos.FlatAppearance.MouseOverBackColor = System.Drawing.Color.LightGray
+        Me.Aceptar_SoloPedidos.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Aceptar_SoloPedidos.Font = New System.Drawing.Font("Tahoma", 15.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Aceptar_SoloPedidos.ForeColor = System.Drawing.Color.Gray
+        Me.Aceptar_SoloPedidos.Location = New System.Drawing.Point(410, 130)
+        Me.Aceptar_SoloPedidos.Name = "Aceptar_SoloPedidos"
+        Me.Aceptar_SoloPedidos.Size = New System.Drawing.Size(141, 45)
+        Me.Aceptar_SoloPedidos.TabIndex = 6
+        Me.Aceptar_SoloPedidos.Text = "Pedidos"
+        Me.Aceptar_SoloPedidos.UseVisualStyleBackColor = False
         '
         'BotConfig
         '
@@ -633,6 +651,7 @@ Partial Public Class PrinciPal
         Me.Controls.Add(Me.Barra)
         Me.Controls.Add(Me.StatusLabel)
         Me.Controls.Add(Me.Aceptar)
+        Me.Controls.Add(Me.Aceptar_SoloPedidos)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.LblFondo)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
