@@ -43,8 +43,8 @@ Public Class FrConfig
         Dim ClDatosATraspasar As String
         Dim CadFiltros As String
 
-        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "FolderSend", ClFolder.Text)
-        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Automatic", Ch_Auto.CheckState)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "FolderSend", ClFolder.Text)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "Automatic", Ch_Auto.CheckState)
 
         If Ch_dia1.CheckState = 1 Then Cldias = Cldias & "1"
         If Ch_Dia2.CheckState = 1 Then Cldias = Cldias & "2"
@@ -76,23 +76,23 @@ Public Class FrConfig
         ' remaining keys are still written.
         On Error Resume Next
 
-        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "AutoDayWeek", Cldias)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "AutoDayWeek", Cldias)
 
         If LTiempos.SelectedIndex > 0 Then
-            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Timer", LTiempos.SelectedItem.ToString)
+            ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "Timer", LTiempos.SelectedItem.ToString)
         End If
-        If LTipoTiempos.SelectedItem > 0 Then
-            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "TypeTimer", LTipoTiempos.SelectedItem.ToString)
+        If LTipoTiempos.SelectedIndex > 0 Then
+            ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "TypeTimer", LTipoTiempos.SelectedItem.ToString)
         End If
-        If LDHora.SelectedItem > 0 Then
-            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "TimeBegin", LDHora.SelectedItem.ToString)
+        If LDHora.SelectedIndex > 0 Then
+            ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "TimeBegin", LDHora.SelectedItem.ToString)
         End If
-        If LHhora.SelectedItem > 0 Then
-            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "TimeEnd", LHhora.SelectedItem.ToString)
+        If LHhora.SelectedIndex > 0 Then
+            ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "TimeEnd", LHhora.SelectedItem.ToString)
         End If
 
-        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "PvPToSend", ClPvPa)
-        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "MovingHistory", ClPvPHist)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "PvPToSend", ClPvPa)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "MovingHistory", ClPvPHist)
 
         On Error GoTo 0
 
@@ -100,13 +100,13 @@ Public Class FrConfig
             ' Saves the positions of the checked items, e.g. items 0 and 2 give "02".
             If ListDatosATraspasar.GetItemChecked(IContador) Then ClDatosATraspasar = ClDatosATraspasar + Trim(IContador)
         Next
-        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "DatosTraspasos", ClDatosATraspasar)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "DatosTraspasos", ClDatosATraspasar)
 
         CadFiltros = ClFiltrosEspeciales.Text
         ' Line breaks become "|||" so the multi-line filter text fits in one INI value. Whatever
         ' reads FiltrosEspeciales must split on "|||".
         CadFiltros = Replace(CadFiltros, vbNewLine, "|||")
-        ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "FiltrosEspeciales", CadFiltros)
+        ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "FiltrosEspeciales", CadFiltros)
 
         direcDroid = ClFolderEmp.Text
         Direc = ClFolderEmp.Text
@@ -122,8 +122,8 @@ Public Class FrConfig
         If Trim(ClEmpresas) = "" Then
             MsgBox("No puede configurar este proceso sin seleccionar una empresa con la que hará los traspasos a Zalterio Droid", MsgBoxStyle.Information)
         Else
-            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Company", ClEmpresas)
-            ModIni.GrabaINI(ClFolderEmp.Text & "\BrineMex.ini", "Droid", "Folder Company", ClFolderEmp.Text)
+            ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "Company", ClEmpresas)
+            ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "Folder Company", ClFolderEmp.Text)
             ModuloEXE_operation = "0"
             R_CopiaTablayDatDrEnl()
         End If
