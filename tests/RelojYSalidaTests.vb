@@ -1,0 +1,77 @@
+Imports Microsoft.Win32
+
+''' <summary>Jobs 6 and 7: the clock's automatic sync, the tray and Salir.</summary>
+Public Class RelojYSalidaTests
+
+    Private Shared Sub Tic(ventana As PrinciPal, veces As Integer)
+        For vez = 1 To veces
+            Llama(ventana, "TiMerT_Tick")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ElRelojSincronizaAlPasarLosMinutosFijados()
+        Dim carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=2", "TypeTimer=Minutos")
+        Using ventana = Abre()
+            Tic(ventana, 2)
+            Assert.False(File.Exists(BaseDatos(carpeta, "01")))
+            Tic(ventana, 1)
+            Assert.True(File.Exists(BaseDatos(carpeta, "01")))
+            Assert.Equal(0, Campo(ventana, "_reservedCount"))
+            Assert.True(ventana.ClockTimer.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ElRelojCuentaHorasYNoCuentaFueraDeDiasNiHoras()
+        Dim carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=1", "TypeTimer=Horas")
+        Using ventana = Abre()
+            Tic(ventana, 60)
+            Assert.False(File.Exists(BaseDatos(carpeta, "01")))
+            Tic(ventana, 1)
+            Assert.True(File.Exists(BaseDatos(carpeta, "01")))
+        End Using
+
+        carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=0")
+        Using ventana = Abre()
+            Tic(ventana, 5)
+            Assert.Equal(5, Campo(ventana, "_reservedCount"))
+            Assert.False(File.Exists(BaseDatos(carpeta, "01")))
+        End Using
+
+        NuevaEmpresa("AutoDayWeek=", "Timer=1", "TimeBegin=Z")
+        Using ventana = Abre()
+            Tic(ventana, 3)
+            Assert.Equal(0, Campo(ventana, "_reservedCount"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SalirEsconderEnLaBandejaYVolverAVer()
+        NuevaEmpresa("Automatic=1")
+        Dim inicio = "SOFTWARE\Microsoft\Windows\CurrentVersion\Run"
+        ' The program names the entry after its own product; inside the test host that is the program's assembly.
+        Dim producto = GetType(PrinciPal).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyProductAttribute), False).Cast(Of Reflection.AssemblyProductAttribute)().Single().Product
+        Try
+            Using ventana = Abre()
+                ventana.BotSalir.PerformClick()
+                Assert.False(ventana.Visible)
+                Assert.Equal(Application.ExecutablePath, Registry.CurrentUser.OpenSubKey(inicio).GetValue(producto))
+
+                ventana.ToolStripMenuItem1.PerformClick()
+                Assert.True(ventana.Visible)
+
+                Llama(ventana, "TimerInicio_Tick")
+                Assert.False(ventana.Visible)
+                Assert.False(ventana.TimerInicio.Enabled)
+
+                ventana.Visible = True
+                ventana.Button1.PerformClick()
+                Assert.Same(ventana.Aceptar, ventana.AcceptButton)
+            End Using
+        Finally
+            Registry.CurrentUser.OpenSubKey(inicio, True)?.DeleteValue(producto, False)
+        End Try
+    End Sub
+
+End Class
