@@ -121,6 +121,7 @@ Module Ayuda
         _ftp = Process.Start(inicio)
         _ftp.BeginOutputReadLine()
         _ftp.BeginErrorReadLine()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() _ftp.Kill()
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() _ftp.Kill()
         For intento = 1 To 100
             Try
