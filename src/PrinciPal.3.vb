@@ -664,7 +664,6 @@ Partial Public Class PrinciPal
     Function X_EjecutaModif() As Boolean
         Dim INI As New cIniArray
         Dim Cambios As New NSNFileControL.NSFile
-        Dim Fichero As String
         Dim yerxOs As String = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "")
 
         X_EjecutaModif = False
@@ -676,13 +675,15 @@ Partial Public Class PrinciPal
                 cnSQL.Open()
                 Cambios.OpenFile(Z_Droid.Direc & "\drenl" & Empresa, Z_Droid.Direc)
                 Do While Not Cambios.Eof
-                    Fichero = LCase(Trim(Cambios.Fields("fichero")))
-                    Select Case Fichero
+                    Select Case LCase(Trim(Cambios.Fields("fichero")))
                         Case "ges10" : X_Addcli(Empresa, Trim(Cambios.Fields("codigo")))
                         Case "artic" : X_AddArtic(Empresa, Trim(Cambios.Fields("codigo")))
                         Case "apunt" : X_AddApunte(Empresa, Trim(Cambios.Fields("codigo")))
+                        Case Else
+                            Cambios.MoveNext()
+                            Continue Do
                     End Select
-                    X_EjecutaModif = X_EjecutaModif Or {"ges10", "artic", "apunt"}.Contains(Fichero)
+                    X_EjecutaModif = True
                     Cambios.MoveNext()
                 Loop
                 Cambios.CloseDB()
@@ -699,9 +700,8 @@ Partial Public Class PrinciPal
         Dim INI As New cIniArray
 
         For Each Empresa In Split(INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Company", ""), ".")
-            If Val(Empresa) > 0 AndAlso Dir(Z_Droid.Direc & "\drenl" & Empresa & ".nsd", vbArchive) <> "" Then
-                Kill(Z_Droid.Direc & "\drenl" & Empresa & ".nsd")
-            End If
+            Dim Registro As String = Z_Droid.Direc & "\drenl" & Empresa & ".nsd"
+            If Val(Empresa) > 0 AndAlso Dir(Registro, vbArchive) <> "" Then Kill(Registro)
         Next
     End Sub
 
