@@ -780,6 +780,7 @@ Partial Public Class PrinciPal
         ' timer is stopped so that DoEvents during the run cannot re-enter this handler.
         If _reservedCount > RVal And RVal > 0 Then
             ClockTimer.Stop()
+            TipoSincro = 0
             Call R_EjecutaTraspaso(True)
             _reservedCount = 0
             ClockTimer.Start()

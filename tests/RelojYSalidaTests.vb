@@ -13,6 +13,8 @@ Public Class RelojYSalidaTests
     Public Sub ElRelojSincronizaAlPasarLosMinutosFijados()
         Dim carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=2", "TypeTimer=Minutos")
         Using ventana = Abre()
+            ' The Pedidos button leaves TipoSincro at 1; the clock must still run the full sync.
+            PonCampo(ventana, "TipoSincro", 1)
             Tic(ventana, 2)
             Assert.False(File.Exists(BaseDatos(carpeta, "01")))
             Tic(ventana, 1)
