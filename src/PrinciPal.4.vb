@@ -190,7 +190,11 @@ Partial Public Class PrinciPal
         Dim theProc As Process
         For Each theProc In System.Diagnostics.Process.GetProcesses()
             If Not (theProc Is Nothing) Then
-                If theProc.ProcessName = "BelriRo" Then Theu = True
+                ' A process that ends while the list is read has no name left to read.
+                Try
+                    If theProc.ProcessName = "BelriRo" Then Theu = True
+                Catch ex As InvalidOperationException
+                End Try
 
             End If
 
