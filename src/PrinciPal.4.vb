@@ -217,23 +217,24 @@ Partial Public Class PrinciPal
     End Sub
 
     ''' <summary>
-    ''' Returns True when any one of the checks passes, not all of them.
+    ''' Returns True only when both the day check and the hour check pass.
     ''' </summary>
     Public Function TestOkSinC() As Boolean
         Dim Bok1 As Boolean
+        Dim Bok2 As Boolean
         Dim Retorno As Boolean = False
 
         ' A "8" anywhere in DiasToSinC passes the day check.
         If InStr(DiasToSinC, "8") Then Bok1 = True
-        ' The DayOfWeek value runs from Sunday 0 to Saturday 6 and is searched for inside
-        ' DiasToSinC.
-        If InStr(DiasToSinC, DateTime.Today.DayOfWeek) Then Bok1 = True
+        ' The settings number the days from Monday 1 to Sunday 7, as Weekday does counting from
+        ' Monday; today's number is searched for inside DiasToSinC.
+        If InStr(DiasToSinC, Weekday(DateTime.Today, FirstDayOfWeek.Monday)) Then Bok1 = True
 
-        ' Hour and minute are not zero-padded and are compared as text; at 9:05 the text is "9:5",
-        ' compared character by character with DHoraToSinc and HHoraToSinC.
-        If Trim(TimeOfDay.Hour) & ":" & Trim(TimeOfDay.Minute) >= DHoraToSinc And Trim(TimeOfDay.Hour) & ":" & Trim(TimeOfDay.Minute) <= HHoraToSinC Then Bok1 = True
+        ' Hour and minute are zero-padded and compared as text; at 9:05 the text is "09:05",
+        ' compared character by character with DHoraToSinc and HHoraToSinC, such as "08:00 ".
+        If Format(TimeOfDay.Hour, "00") & ":" & Format(TimeOfDay.Minute, "00") >= DHoraToSinc And Format(TimeOfDay.Hour, "00") & ":" & Format(TimeOfDay.Minute, "00") <= HHoraToSinC Then Bok2 = True
 
-        If Not Bok1 Then
+        If Not (Bok1 And Bok2) Then
         Else
             Retorno = True
         End If

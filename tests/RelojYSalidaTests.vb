@@ -11,7 +11,7 @@ Public Class RelojYSalidaTests
 
     <Fact>
     Public Sub ElRelojSincronizaAlPasarLosMinutosFijados()
-        Dim carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=2", "TypeTimer=Minutos")
+        Dim carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=2", "TypeTimer=Minutos", "TimeBegin=00:00", "TimeEnd=23:59")
         Using ventana = Abre()
             ' The Pedidos button leaves TipoSincro at 1; the clock must still run the full sync.
             PonCampo(ventana, "TipoSincro", 1)
@@ -26,7 +26,7 @@ Public Class RelojYSalidaTests
 
     <Fact>
     Public Sub ElRelojCuentaHorasYNoCuentaFueraDeDiasNiHoras()
-        Dim carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=1", "TypeTimer=Horas")
+        Dim carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=1", "TypeTimer=Horas", "TimeBegin=00:00", "TimeEnd=23:59")
         Using ventana = Abre()
             Tic(ventana, 60)
             Assert.False(File.Exists(BaseDatos(carpeta, "01")))
@@ -34,7 +34,7 @@ Public Class RelojYSalidaTests
             Assert.True(File.Exists(BaseDatos(carpeta, "01")))
         End Using
 
-        carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=0")
+        carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=0", "TimeBegin=00:00", "TimeEnd=23:59")
         Using ventana = Abre()
             Tic(ventana, 5)
             Assert.Equal(5, Campo(ventana, "_reservedCount"))
@@ -46,6 +46,34 @@ Public Class RelojYSalidaTests
             Tic(ventana, 3)
             Assert.Equal(0, Campo(ventana, "_reservedCount"))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ElRelojSoloCuentaEnLosDiasYEnLasHorasFijados()
+        NuevaEmpresa()
+        Dim zona = Environment.GetEnvironmentVariable("TZ")
+        Try
+            ' A time zone where it is now five in the morning, an hour of one digit.
+            Dim desfase = 5 - Date.UtcNow.Hour
+            If desfase < -12 Then desfase += 24
+            Environment.SetEnvironmentVariable("TZ", "Etc/GMT" & If(desfase > 0, "-", "+") & Math.Abs(desfase))
+            TimeZoneInfo.ClearCachedData()
+            Using ventana = Abre()
+                PonCampo(ventana, "DiasToSinC", "8")
+                PonCampo(ventana, "DHoraToSinc", "04:00 ")
+                PonCampo(ventana, "HHoraToSinC", "06:00 ")
+                Assert.True(ventana.TestOkSinC())
+                ' Sunday is day 7 in the settings.
+                PonCampo(ventana, "DiasToSinC", CStr(If(Today.DayOfWeek = DayOfWeek.Sunday, 7, Today.DayOfWeek)))
+                Assert.True(ventana.TestOkSinC())
+                ' An allowed day outside the hours.
+                PonCampo(ventana, "HHoraToSinC", "04:30 ")
+                Assert.False(ventana.TestOkSinC())
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("TZ", zona)
+            TimeZoneInfo.ClearCachedData()
+        End Try
     End Sub
 
     <Fact>
