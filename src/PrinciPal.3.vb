@@ -540,12 +540,12 @@ Partial Public Class PrinciPal
 
                 _DescargarFicheroFTP(numDOCUE(I))
 
-                If (FileLen(NameFichSaveToSERv & numDOCUE(I)) = 0) Or (Dir(NameFichSaveToSERv & numDOCUE(I), vbArchive) = "") Then
+                If (Dir(NameFichSaveToSERv & numDOCUE(I), vbArchive) = "") OrElse (FileLen(NameFichSaveToSERv & numDOCUE(I)) = 0) Then
 
                     nDo = 0
                     Do While nDo < 5
 
-                        If (FileLen(NameFichSaveToSERv & numDOCUE(I)) <> 0) Or (Dir(NameFichSaveToSERv & numDOCUE(I), vbArchive) <> "") Then
+                        If (Dir(NameFichSaveToSERv & numDOCUE(I), vbArchive) <> "") AndAlso (FileLen(NameFichSaveToSERv & numDOCUE(I)) <> 0) Then
                             Exit Do
                         End If
                         'SE DA LA POSIBILIDAD DE QUE NO SE SUBA A TIEMPO
@@ -578,7 +578,8 @@ Partial Public Class PrinciPal
     End Sub
     ''' <summary>
     ''' There is no Try here: a failed download throws to the caller. The file is read as UTF-8 text
-    ''' and rewritten as UTF-8, overwriting any local copy with that name.
+    ''' and rewritten as UTF-8, overwriting any local copy with that name; an empty order, not
+    ''' uploaded yet, writes no file.
     ''' </summary>
     Sub _DescargarFicheroFTP(ByVal elfichero As String)
 
@@ -614,9 +615,11 @@ Partial Public Class PrinciPal
         reader = New StreamReader(request.GetResponse().GetResponseStream, System.Text.Encoding.UTF8)
         Dim str As String = reader.ReadToEnd
 
-        Dim writer As StreamWriter = New StreamWriter(NameFileOnLinux, False, Encoding.UTF8)
-        writer.Write(str)
-        writer.Close()
+        If str <> "" Then
+            Dim writer As StreamWriter = New StreamWriter(NameFileOnLinux, False, Encoding.UTF8)
+            writer.Write(str)
+            writer.Close()
+        End If
         reader.Close()
 
     End Sub

@@ -68,12 +68,16 @@ Public Class SincronizacionTests
     Public Sub SoloPedidosDescargaLosPedidosSinConstruirBases()
         Dim carpeta = NuevaEmpresa()
         Dim pedido = PonPedido("pedido_2.txt")
+        File.WriteAllText(EnServidor("Pedidos", "pedido_vacio.txt"), "")
         Using ventana = Abre()
             PonCampo(ventana, "TipoSincro", 1)
             ventana.R_EjecutaTraspaso(True)
         End Using
         Assert.Equal({"pedido_2.txt"}, Directory.GetFiles(Path.Combine(carpeta, "ldroid")).Select(Function(f) Path.GetFileName(f)))
         Assert.Equal(pedido, File.ReadAllText(Path.Combine(carpeta, "ldroid", "pedido_2.txt")))
+        ' An order that arrives empty stays on the server for the next run.
+        Assert.False(File.Exists(EnServidor("Pedidos", "pedido_2.txt")))
+        Assert.True(File.Exists(EnServidor("Pedidos", "pedido_vacio.txt")))
         Assert.False(File.Exists(EnServidor(Numero & "_01")))
     End Sub
 
