@@ -21,6 +21,7 @@ Public Class FrConfig
                 Dim sr As StreamReader
                 sr = New StreamReader(RutaFichero)
                 Recorde = Mid(sr.ReadLine, 1, 40)
+                sr.Close()
                 ListEmP.Items.Add(Cont & "  " & Trim(Recorde))
                 Encontrada = True
             End If

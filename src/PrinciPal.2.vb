@@ -446,6 +446,12 @@ Siguient8:
         _management10File.CloseDB()
         _stockFile.CloseDB()
         _articlePriceFile.CloseDB()
+        _articleOfferFile.CloseDB()
+        _customerOfferFile.CloseDB()
+        _customerDetailFile.CloseDB()
+        _invoiceFile.CloseDB()
+        PpagV.CloseDB()
+        CBarrA.CloseDB()
         If ActivYear = True Then ApuntOld.CloseDB()
 
 

@@ -136,6 +136,7 @@ Partial Public Class PrinciPal
                     LeerRegistro = ""
                 End If
             Next
+            Key.Close()
 
         End If
 
@@ -731,6 +732,7 @@ Partial Public Class PrinciPal
 
                     fil = New System.IO.StreamReader(PathEmp)
                     EmpTolDroid.Add(Trim(Format(Y, "00")) & Mid(fil.ReadLine, 1, 40))
+                    fil.Close()
 
                 End If
             End If

@@ -28,7 +28,7 @@ Partial Public Class PrinciPal
         ' B_BlocClientes reads the current record of _management10File, so this filter must come
         ' before it.
         _management10File.Filter("codigo = " & CodCli)
-        If _management10File.RecordCount = 0 Then Exit Sub
+        If _management10File.RecordCount = 0 Then _management10File.CloseDB() : Exit Sub
         Elsql = B_BlocClientes(NumEmp)
         FLite = New SQLiteCommand(Elsql, cnSQL)
         FLite.ExecuteNonQuery()
@@ -77,7 +77,7 @@ Partial Public Class PrinciPal
 
         ArtiC.Filter("codigo del articulo= " & CodArtic)
         ' When the article is missing, no price or stock rows are inserted either.
-        If ArtiC.RecordCount = 0 Then Exit Sub
+        If ArtiC.RecordCount = 0 Then ArtiC.CloseDB() : _stockFile.CloseDB() : _articlePriceFile.CloseDB() : Exit Sub
 
         Elsql = B_BlocArticulos(NumEmp)
         FLite = New SQLiteCommand(Elsql, cnSQL)
@@ -276,6 +276,7 @@ Partial Public Class PrinciPal
                     End If
             End Select
 
+            rkApps.Close()
             rkApps = Nothing
 
         Catch ex As Exception

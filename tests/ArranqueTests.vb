@@ -14,6 +14,9 @@ Public Class ArranqueTests
             Assert.Equal("artic;familia;a;m", Campo(ventana, "FiltrostoSend"))
             Assert.Equal("01EMPRESA DE EJEMPLO S.L.", CType(Campo(ventana, "EmpTolDroid"), Collection)(1))
             Assert.Equal(FtpUrl, Campo(ventana, "NombreFtpZalterio"))
+            ' The company's file is closed once read: nothing holds it.
+            ventana.FoundEmp(carpeta, ".01")
+            File.Open(Path.Combine(carpeta, "total01.gnt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         End Using
     End Sub
 

@@ -60,6 +60,7 @@ Public Class ConfiguracionTests
             dialogo.ClFolderEmp.Text = carpeta
             dialogo.FoundEmp()
             Assert.Equal({"01  EMPRESA DE EJEMPLO S.L.", "03  EMPRESA DE EJEMPLO S.L."}, dialogo.ListEmP.Items.Cast(Of String)())
+            File.Open(Path.Combine(carpeta, "total03.gnt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
             Assert.Equal(carpeta & "\ldroid", dialogo.ClFolder.Text)
             dialogo.ClFolder.Text = "/otra"
             dialogo.FoundEmp()
