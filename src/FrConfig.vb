@@ -79,16 +79,16 @@ Public Class FrConfig
 
         ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "AutoDayWeek", Cldias)
 
-        If LTiempos.SelectedIndex > 0 Then
+        If LTiempos.SelectedIndex >= 0 Then
             ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "Timer", LTiempos.SelectedItem.ToString)
         End If
-        If LTipoTiempos.SelectedIndex > 0 Then
+        If LTipoTiempos.SelectedIndex >= 0 Then
             ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "TypeTimer", LTipoTiempos.SelectedItem.ToString)
         End If
-        If LDHora.SelectedIndex > 0 Then
+        If LDHora.SelectedIndex >= 0 Then
             ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "TimeBegin", LDHora.SelectedItem.ToString)
         End If
-        If LHhora.SelectedIndex > 0 Then
+        If LHhora.SelectedIndex >= 0 Then
             ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "TimeEnd", LHhora.SelectedItem.ToString)
         End If
 
@@ -218,7 +218,7 @@ Public Class FrConfig
 
     Private Sub botFoldEmp_Click(sender As Object, e As EventArgs) Handles botFoldEmp.Click
         Dim ehproceso As New FolderBrowserDialog
-        ehproceso.ShowDialog()
+        If ehproceso.ShowDialog() <> DialogResult.OK Then Exit Sub
         ClFolderEmp.Text = ehproceso.SelectedPath
         Call FoundEmp()
     End Sub
@@ -244,7 +244,7 @@ Public Class FrConfig
 
     Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
         Dim dialogo As New FolderBrowserDialog
-        dialogo.ShowDialog()
+        If dialogo.ShowDialog() <> DialogResult.OK Then Exit Sub
         ClFolder.Text = dialogo.SelectedPath
     End Sub
 
