@@ -265,7 +265,7 @@ Siguient8:
 
                 Else
                     If Trim(PvpToSend) > " " Then
-                        If InStr(PvpToSend, _articlePriceFile.KField(10, 0)) > 0 Then
+                        If InStr(PvpToSend, Format(Val(_articlePriceFile.KField(10, 0)), "00") & ".") > 0 Then
                             SqlVar = "INSERT INTO " + oEmpresas + "(descuento,pvp,tipopvp,codearticle) values (" + DatoToSQL(_articlePriceFile.KField(5, 0)) + "," + DatoToSQL(_articlePriceFile.KField(4, 0)) + "," + DatoToSQL(_articlePriceFile.KField(10, 0)) + "," + DatoToSQL(_articlePriceFile.KField(1, 0)) + ");"
                             ComanT = New Data.SQLite.SQLiteCommand(SqlVar, NConn)
                             ComanT.ExecuteNonQuery()
