@@ -174,11 +174,10 @@ Partial Public Class PrinciPal
         End If
 
         If Dir(yerxOs, vbDirectory) = "" Then
-            If SinComentario Then
+            If Not SinComentario Then
                 MsgBox("No puede continuar porque no es reconocible esta carpeta o directorio para almacenar los datos. Inc.1003. Revise su configuración", MsgBoxStyle.Information)
-                Exit Sub
             End If
-
+            Exit Sub
         End If
 
         '************************************************************************************
