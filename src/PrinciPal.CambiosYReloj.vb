@@ -14,8 +14,8 @@ Partial Public Class PrinciPal
         Dim z As New cIniArray
 
         Dim Elsql As String
-        _management10File.OpenFile(Z_Droid.Direc & "\ges10" & NumEmp & ".nsd", Z_Droid.Direc)
-        _management10File.Filter("")
+        _customerFile.OpenFile(Z_Droid.Direc & "\ges10" & NumEmp & ".nsd", Z_Droid.Direc)
+        _customerFile.Filter("")
         ' The row is deleted before the source is checked, so a client no longer found in the
         ' ges10 file is also removed from SQLite and is not re-added.
         Elsql = "DELETE FROM  clients_" & NumEmp & " WHERE codigo= @codigo"
@@ -25,15 +25,15 @@ Partial Public Class PrinciPal
         FLite.ExecuteNonQuery()
         FLite.Dispose()
 
-        ' B_BlocClientes reads the current record of _management10File, so this filter must come
+        ' B_BlocClientes reads the current record of _customerFile, so this filter must come
         ' before it.
-        _management10File.Filter("codigo = " & CodCli)
-        If _management10File.RecordCount = 0 Then _management10File.CloseDB() : Exit Sub
+        _customerFile.Filter("codigo = " & CodCli)
+        If _customerFile.RecordCount = 0 Then _customerFile.CloseDB() : Exit Sub
         Elsql = B_BlocClientes(NumEmp)
         FLite = New SQLiteCommand(Elsql, cnSQL)
         FLite.ExecuteNonQuery()
         FLite.Dispose()
-        _management10File.CloseDB()
+        _customerFile.CloseDB()
 
     End Sub
 
@@ -119,7 +119,7 @@ Partial Public Class PrinciPal
 
 
     ''' <summary>
-    ''' Builds one INSERT from the current _management10File record, so the caller must have
+    ''' Builds one INSERT from the current _customerFile record, so the caller must have
     ''' positioned it first.
     ''' </summary>
     Public Function B_BlocClientes(ByVal NUmEMp As String) As String
@@ -129,18 +129,18 @@ Partial Public Class PrinciPal
 
         ' Agent, payment and price type default to "01" and are replaced only when DatNumeric of
         ' the field exceeds 1, so a value of 0 or 1 still stores "01".
-        If DatNumeric(_management10File.KField(25, 0)) > 1 Then CodAGente = _management10File.KField(25, 0)
-        If DatNumeric(_management10File.KField(23, 0)) > 1 Then CodFPago = _management10File.KField(23, 0)
-        If DatNumeric(_management10File.KField(40, 0)) > 1 Then CodTIPOPVP = _management10File.KField(40, 0)
+        If DatNumeric(_customerFile.KField(25, 0)) > 1 Then CodAGente = _customerFile.KField(25, 0)
+        If DatNumeric(_customerFile.KField(23, 0)) > 1 Then CodFPago = _customerFile.KField(23, 0)
+        If DatNumeric(_customerFile.KField(40, 0)) > 1 Then CodTIPOPVP = _customerFile.KField(40, 0)
 
         ' The column list and the value list must stay in the same order; banco is built from
         ' fields 16 to 19 combined with +.
         B_BlocClientes = "INSERT INTO  clients_" & NUmEMp & "(agente,fpago,tipopvp,dtoespecial,dtolineal,codigo,nombre,rsocial,NIFCIF,cbarras,direccion,poblacion,provincia,tlf,email,contactar,banco,cp,pais,movil,bloqueado) values (" & _
-        DatoToSQL(CodAGente) & "," & DatoToSQL(CodFPago) & "," & DatoToSQL(CodTIPOPVP) & "," & DatoToSQL(_management10File.KField(27, 0)) & "," & DatoToSQL(_management10File.KField(26, 0)) & _
-         "," & DatoToSQL(_management10File.KField(1, 0)) & "," & DatoToSQL(_management10File.KField(2, 0)) & "," & DatoToSQL(_management10File.KField(45, 0)) & "," & DatoToSQL(_management10File.KField(35, 0)) & "," & DatoToSQL(_management10File.KField(44, 0)) & _
-            "," & DatoToSQL(_management10File.KField(4, 0)) & "," & DatoToSQL(_management10File.KField(5, 0)) & "," & DatoToSQL(_management10File.KField(6, 0)) & "," & DatoToSQL(_management10File.KField(11, 0)) & "," & DatoToSQL(_management10File.KField(22, 0)) & _
-            "," & DatoToSQL((_management10File.KField(15, 0))) & "," & DatoToSQL(_management10File.KField(16, 0) + _management10File.KField(17, 0) + _management10File.KField(18, 0) + _management10File.KField(19, 0)) & "," & DatoToSQL(_management10File.KField(8, 0)) & _
-            "," & DatoToSQL(_management10File.KField(7, 0)) & "," & DatoToSQL(_management10File.KField(14, 0)) & "," & DatoToSQL(_management10File.KField(47, 0)) & ");"
+        DatoToSQL(CodAGente) & "," & DatoToSQL(CodFPago) & "," & DatoToSQL(CodTIPOPVP) & "," & DatoToSQL(_customerFile.KField(27, 0)) & "," & DatoToSQL(_customerFile.KField(26, 0)) & _
+         "," & DatoToSQL(_customerFile.KField(1, 0)) & "," & DatoToSQL(_customerFile.KField(2, 0)) & "," & DatoToSQL(_customerFile.KField(45, 0)) & "," & DatoToSQL(_customerFile.KField(35, 0)) & "," & DatoToSQL(_customerFile.KField(44, 0)) & _
+            "," & DatoToSQL(_customerFile.KField(4, 0)) & "," & DatoToSQL(_customerFile.KField(5, 0)) & "," & DatoToSQL(_customerFile.KField(6, 0)) & "," & DatoToSQL(_customerFile.KField(11, 0)) & "," & DatoToSQL(_customerFile.KField(22, 0)) & _
+            "," & DatoToSQL((_customerFile.KField(15, 0))) & "," & DatoToSQL(_customerFile.KField(16, 0) + _customerFile.KField(17, 0) + _customerFile.KField(18, 0) + _customerFile.KField(19, 0)) & "," & DatoToSQL(_customerFile.KField(8, 0)) & _
+            "," & DatoToSQL(_customerFile.KField(7, 0)) & "," & DatoToSQL(_customerFile.KField(14, 0)) & "," & DatoToSQL(_customerFile.KField(47, 0)) & ");"
 
     End Function
 

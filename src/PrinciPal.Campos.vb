@@ -39,7 +39,7 @@ Partial Public Class PrinciPal
     Dim data As New DataSet    ' We'll fill this with data from an SQLite file
     Dim ArtiC As New NSNFileControL.NSFile
     Dim ApunT As New NSNFileControL.NSFile
-    Dim _management10File As New NSNFileControL.NSFile
+    Dim _customerFile As New NSNFileControL.NSFile
     Dim _stockFile As New NSNFileControL.NSFile
     Dim _articlePriceFile As New NSNFileControL.NSFile
     Dim _debtorFile As New NSNFileControL.NSFile

@@ -11,7 +11,7 @@ Imports System.Text
 Partial Public Class PrinciPal
     Inherits System.Windows.Forms.Form
 
-    Private _reservedCount As Integer
+    Private _tickCount As Integer
 
     ''' <summary>
     ''' Strips every single quote rather than doubling it, then trims and wraps the value in quotes.
@@ -768,7 +768,7 @@ Partial Public Class PrinciPal
         ' Ticks only count while TestOkSinC allows it.
         If Not TestOkSinC() Then Exit Sub
 
-        _reservedCount = _reservedCount + 1
+        _tickCount = _tickCount + 1
 
         ' A TypeTimer starting with "h" means hours. Timer "2" then gives 120 ticks, and any other
         ' type means minutes. A value of 0 or a non-numeric value never triggers a run.
@@ -782,11 +782,11 @@ Partial Public Class PrinciPal
 
         ' The count must exceed RVal, so with RVal 2 the run starts on the third counted tick. The
         ' timer is stopped so that DoEvents during the run cannot re-enter this handler.
-        If _reservedCount > RVal And RVal > 0 Then
+        If _tickCount > RVal And RVal > 0 Then
             ClockTimer.Stop()
             TipoSincro = 0
             Call R_EjecutaTraspaso(True)
-            _reservedCount = 0
+            _tickCount = 0
             ClockTimer.Start()
         End If
 

@@ -19,7 +19,7 @@ Public Class RelojYSalidaTests
             Assert.False(File.Exists(BaseDatos(carpeta, "01")))
             Tic(ventana, 1)
             Assert.True(File.Exists(BaseDatos(carpeta, "01")))
-            Assert.Equal(0, Campo(ventana, "_reservedCount"))
+            Assert.Equal(0, Campo(ventana, "_tickCount"))
             Assert.True(ventana.ClockTimer.Enabled)
         End Using
     End Sub
@@ -37,14 +37,14 @@ Public Class RelojYSalidaTests
         carpeta = NuevaEmpresa("AutoDayWeek=8", "Timer=0", "TimeBegin=00:00", "TimeEnd=23:59")
         Using ventana = Abre()
             Tic(ventana, 5)
-            Assert.Equal(5, Campo(ventana, "_reservedCount"))
+            Assert.Equal(5, Campo(ventana, "_tickCount"))
             Assert.False(File.Exists(BaseDatos(carpeta, "01")))
         End Using
 
         NuevaEmpresa("AutoDayWeek=", "Timer=1", "TimeBegin=Z")
         Using ventana = Abre()
             Tic(ventana, 3)
-            Assert.Equal(0, Campo(ventana, "_reservedCount"))
+            Assert.Equal(0, Campo(ventana, "_tickCount"))
         End Using
     End Sub
 
