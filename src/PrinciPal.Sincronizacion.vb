@@ -35,7 +35,7 @@ Partial Public Class PrinciPal
 
     Sub Configuracion_GENeral()
         Dim INI As New cIniArray
-        Dim ganExe As String
+        Dim Empresas As String
         Dim Util As New NSGUTIL.Util
 
         ' The list is cleared so that reloading after the config dialog does not add every company
@@ -57,9 +57,9 @@ Partial Public Class PrinciPal
         Else
             Z_Droid.direcDroid = Z_Droid.Direc
 
-            ganExe = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Company", "")
+            Empresas = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Company", "")
 
-            FoundEmp(Z_Droid.Direc, ganExe)
+            FoundEmp(Z_Droid.Direc, Empresas)
 
             Carga_DAtos_del_IVA()
             Z_Droid.ModuloEXE_operation = Val(INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Automatic", ""))
@@ -116,14 +116,14 @@ Partial Public Class PrinciPal
     Private Function LeerRegistro(Valoresreg As String) As String
         Dim name As String
         Dim Key As RegistryKey
-        Dim NiNE As String
+        Dim ClaveRegistro As String
 
         LeerRegistro = ""
-        NiNE = "Software\NSN\Contanet_Gestion\Settings"
+        ClaveRegistro = "Software\NSN\Contanet_Gestion\Settings"
 
 
         ' Open the Registry sub key.
-        Key = Registry.CurrentUser.OpenSubKey(NiNE, False)
+        Key = Registry.CurrentUser.OpenSubKey(ClaveRegistro, False)
         If Not Key Is Nothing Then
 
             ' Retrieve a list containing all the setting names.
@@ -147,7 +147,7 @@ Partial Public Class PrinciPal
     ''' </summary>
     Sub R_EjecutaTraspaso(Optional SinComentario As Boolean = False)
         Dim INI As New cIniArray
-        Dim yerxOs As String
+        Dim CarpetaEnvio As String
         Dim I As Integer
 
 
@@ -158,22 +158,22 @@ Partial Public Class PrinciPal
         Z_Droid.NumberReg = LeerRegistro("register")
         Z_Droid.NumberReg = Replace(Z_Droid.NumberReg, "-", "")
 
-        yerxOs = ""
+        CarpetaEnvio = ""
 
-        yerxOs = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "")
+        CarpetaEnvio = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "")
 
-        If Trim(yerxOs) < " " Then
+        If Trim(CarpetaEnvio) < " " Then
             If Not SinComentario Then
                 MsgBox("No puede continuar porque no ha asignado una carpeta donde almacenar las bases de datos para la tablet . 1002. Revise su configuración", MsgBoxStyle.Information)
                 Exit Sub
             End If
         Else
-            If Not System.IO.Directory.Exists(yerxOs) Then
-                System.IO.Directory.CreateDirectory(yerxOs)
+            If Not System.IO.Directory.Exists(CarpetaEnvio) Then
+                System.IO.Directory.CreateDirectory(CarpetaEnvio)
             End If
         End If
 
-        If Dir(yerxOs, vbDirectory) = "" Then
+        If Dir(CarpetaEnvio, vbDirectory) = "" Then
             If Not SinComentario Then
                 MsgBox("No puede continuar porque no es reconocible esta carpeta o directorio para almacenar los datos. Inc.1003. Revise su configuración", MsgBoxStyle.Information)
             End If
@@ -198,7 +198,7 @@ Partial Public Class PrinciPal
 
                 ' TraspasarFTP and CargaFicheroFTP rebuild this same file name, so all three must
                 ' stay in step.
-                Z_Droid.PaTH = yerxOs & "\" & Z_Droid.NumberReg & "_" & ComunSQL
+                Z_Droid.PaTH = CarpetaEnvio & "\" & Z_Droid.NumberReg & "_" & ComunSQL
                 CommandStringQLite = "Data Source=" & Z_Droid.PaTH & ";Version=3;"
 
                 If TipoSincro = 0 Then
@@ -388,20 +388,20 @@ Partial Public Class PrinciPal
     End Sub
 
     Sub TraspasarFTP()
-        Dim yerxOs As String
+        Dim CarpetaEnvio As String
         Dim I As Integer
         Dim INI As New cIniArray
 
-        yerxOs = INI.LeeINI(Z_Droid.direcDroid & "\LKdroid.ini", "Droid", "FolderSend", "")
+        CarpetaEnvio = INI.LeeINI(Z_Droid.direcDroid & "\LKdroid.ini", "Droid", "FolderSend", "")
 
-        If Trim(yerxOs) < " " Then
+        If Trim(CarpetaEnvio) < " " Then
             MsgBox("No puede continuar porque no ha asignado una carpeta donde almacenar las bases de datos para la tablet . 1002. Revise su configuración", MsgBoxStyle.Information)
             Z_Droid.THeEnd = -1
             Exit Sub
         End If
 
 
-        If Dir(yerxOs, vbDirectory) = "" Then
+        If Dir(CarpetaEnvio, vbDirectory) = "" Then
             MsgBox("No puede continuar porque no es reconocible esta carpeta o directorio para almacenar los datos. Inc.1003. Revise su configuración", MsgBoxStyle.Information)
             Z_Droid.THeEnd = -1
             Exit Sub
@@ -421,7 +421,7 @@ Partial Public Class PrinciPal
                 Z_Droid.Comun = EmpTrs(I)
                 ComunSQL = EmpTrs(I)
 
-                Z_Droid.PaTH = yerxOs & "\" & Z_Droid.NumberReg & "_" & ComunSQL
+                Z_Droid.PaTH = CarpetaEnvio & "\" & Z_Droid.NumberReg & "_" & ComunSQL
                 CommandStringQLite = "Data Source=" & Z_Droid.PaTH & ";Version=3;"
 
                 If Not Dir(Z_Droid.PaTH, vbArchive) = "" Then
@@ -495,9 +495,9 @@ Partial Public Class PrinciPal
         Dim NameDirectory As String
         Dim INI As New cIniArray
         Dim listaFiles As String
-        Dim numDOCUE() As String
+        Dim Pedidos() As String
         Dim I As Long = 0
-        Dim NameFichSaveToSERv = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "") & "\"
+        Dim CarpetaLocal = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "") & "\"
         Dim nDo As Integer
 
         NameLKServer = NombreFtpZalterio
@@ -522,35 +522,35 @@ Partial Public Class PrinciPal
 
             ' The listing ends with a line break, so the last entry is empty and the Trim check
             ' below skips it.
-            numDOCUE = Split(listaFiles, vbCrLf)
+            Pedidos = Split(listaFiles, vbCrLf)
         Catch ex As Exception
             ' A listing failure ends the download phase silently. Nothing is downloaded or
             ' deleted.
             Exit Sub
         End Try
 
-        For I = 0 To UBound(numDOCUE)
-            StatusLabel.Text = "Traspasando Desde el Servidor El Pedido: " & numDOCUE(I)
-            Call _GaugeBar(Barra, 1, UBound(numDOCUE), I + 1, Color.Aquamarine)
+        For I = 0 To UBound(Pedidos)
+            StatusLabel.Text = "Traspasando Desde el Servidor El Pedido: " & Pedidos(I)
+            Call _GaugeBar(Barra, 1, UBound(Pedidos), I + 1, Color.Aquamarine)
             Application.DoEvents()
 
             ' Server-supplied names are written only when they resolve inside the local folder. A
             ' name such as "..\x" is skipped.
-            If Not Trim(numDOCUE(I)) = Nothing AndAlso NombreEnCarpeta(NameFichSaveToSERv, numDOCUE(I)) Then
+            If Not Trim(Pedidos(I)) = Nothing AndAlso NombreEnCarpeta(CarpetaLocal, Pedidos(I)) Then
 
-                _DescargarFicheroFTP(numDOCUE(I))
+                _DescargarFicheroFTP(Pedidos(I))
 
-                If (Dir(NameFichSaveToSERv & numDOCUE(I), vbArchive) = "") OrElse (FileLen(NameFichSaveToSERv & numDOCUE(I)) = 0) Then
+                If (Dir(CarpetaLocal & Pedidos(I), vbArchive) = "") OrElse (FileLen(CarpetaLocal & Pedidos(I)) = 0) Then
 
                     nDo = 0
                     Do While nDo < 5
 
-                        If (Dir(NameFichSaveToSERv & numDOCUE(I), vbArchive) <> "") AndAlso (FileLen(NameFichSaveToSERv & numDOCUE(I)) <> 0) Then
+                        If (Dir(CarpetaLocal & Pedidos(I), vbArchive) <> "") AndAlso (FileLen(CarpetaLocal & Pedidos(I)) <> 0) Then
                             Exit Do
                         End If
                         'SE DA LA POSIBILIDAD DE QUE NO SE SUBA A TIEMPO
                         nDo = nDo + 1
-                        _DescargarFicheroFTP(numDOCUE(I))
+                        _DescargarFicheroFTP(Pedidos(I))
                     Loop
 
                 End If
@@ -561,12 +561,12 @@ Partial Public Class PrinciPal
 
         ' Deletion runs only after all downloads. Only names whose local file exists are deleted,
         ' so an order that never arrived stays on the server for the next run.
-        For I = 0 To UBound(numDOCUE)
-            StatusLabel.Text = "Eliminando del Servidor El Pedido :" & numDOCUE(I)
-            Call _GaugeBar(Barra, 1, UBound(numDOCUE), I + 1, Color.Purple)
-            If Not Trim(NameFichSaveToSERv & numDOCUE(I)) = Nothing AndAlso NombreEnCarpeta(NameFichSaveToSERv, numDOCUE(I)) Then
-                If Not Dir(NameFichSaveToSERv & numDOCUE(I), vbArchive) = "" Then
-                    _EliminarFicherosFTP(numDOCUE(I))
+        For I = 0 To UBound(Pedidos)
+            StatusLabel.Text = "Eliminando del Servidor El Pedido :" & Pedidos(I)
+            Call _GaugeBar(Barra, 1, UBound(Pedidos), I + 1, Color.Purple)
+            If Not Trim(CarpetaLocal & Pedidos(I)) = Nothing AndAlso NombreEnCarpeta(CarpetaLocal, Pedidos(I)) Then
+                If Not Dir(CarpetaLocal & Pedidos(I), vbArchive) = "" Then
+                    _EliminarFicherosFTP(Pedidos(I))
 
                 End If
 
@@ -584,7 +584,7 @@ Partial Public Class PrinciPal
     Sub _DescargarFicheroFTP(ByVal elfichero As String)
 
         Dim INI As New cIniArray
-        Dim NameFileOnLinux As String
+        Dim FicheroLocal As String
 
         Dim NameLKServer As String
         Dim NameDirectory As String
@@ -592,7 +592,7 @@ Partial Public Class PrinciPal
         Dim carpetaLocal As String = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "") & "\"
         If Not NombreEnCarpeta(carpetaLocal, elfichero) Then Exit Sub
 
-        NameFileOnLinux = carpetaLocal & elfichero
+        FicheroLocal = carpetaLocal & elfichero
 
         NameLKServer = NombreFtpZalterio
 
@@ -616,7 +616,7 @@ Partial Public Class PrinciPal
         Dim str As String = reader.ReadToEnd
 
         If str <> "" Then
-            Dim writer As StreamWriter = New StreamWriter(NameFileOnLinux, False, Encoding.UTF8)
+            Dim writer As StreamWriter = New StreamWriter(FicheroLocal, False, Encoding.UTF8)
             writer.Write(str)
             writer.Close()
         End If
@@ -667,12 +667,12 @@ Partial Public Class PrinciPal
     Function X_EjecutaModif() As Boolean
         Dim INI As New cIniArray
         Dim Cambios As New NSNFileControL.NSFile
-        Dim yerxOs As String = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "")
+        Dim CarpetaEnvio As String = INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "FolderSend", "")
 
         X_EjecutaModif = False
         EmpTrs = Split(INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Company", ""), ".")
         For Each Empresa In EmpTrs
-            Dim BaseDatos As String = yerxOs & "\" & Z_Droid.NumberReg & "_" & Empresa
+            Dim BaseDatos As String = CarpetaEnvio & "\" & Z_Droid.NumberReg & "_" & Empresa
             If Val(Empresa) > 0 AndAlso Dir(Z_Droid.Direc & "\drenl" & Empresa & ".nsd", vbArchive) <> "" AndAlso Dir(BaseDatos, vbArchive) <> "" Then
                 cnSQL.ConnectionString = "Data Source=" & BaseDatos & ";Version=3;"
                 cnSQL.Open()
