@@ -161,7 +161,7 @@ Public Class FrConfig
     ''' <summary>
     ''' Fills the lists and shows what LKdroid.ini in the located company folder holds.
     ''' </summary>
-    Sub configuracion_GEneral()
+    Sub Configuracion_General()
         Dim INI As New cIniArray
         Dim Fichero As String = Direc & "\LKdroid.ini"
 
@@ -223,7 +223,7 @@ Public Class FrConfig
         Call FoundEmp()
     End Sub
     Private Sub FrConfig_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        configuracion_GEneral()
+        Configuracion_General()
     End Sub
     ''' <summary>
     ''' Escape reaches the form from any control because KeyPreview is set.

@@ -20,7 +20,7 @@ Partial Public Class PrinciPal
 #End Region
 
 #Region "SubIVA"
-    Public Sub Carga_DAtos_del_IVA() '23/10/2018
+    Public Sub Carga_Datos_del_IVA() '23/10/2018
         Dim Direccion As String = Direc & "\IVADAT.CON"
         Dim g As String
         Dim fd As New Single

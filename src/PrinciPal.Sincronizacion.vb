@@ -33,7 +33,7 @@ Partial Public Class PrinciPal
 
     End Function
 
-    Sub Configuracion_GENeral()
+    Sub Configuracion_General()
         Dim INI As New cIniArray
         Dim Empresas As String
         Dim Util As New NSGUTIL.Util
@@ -44,7 +44,7 @@ Partial Public Class PrinciPal
         If IFOpenMyExe() Then
         End If
 
-        Util.LocalizaEMpresa(Nothing, Z_Droid.Direc, Z_Droid.DirExe, Z_Droid.Comun, Z_Droid.NameEMp)
+        Util.LocalizaEMpresa(Nothing, Z_Droid.Direc, Z_Droid.DirExe, Z_Droid.Comun, Z_Droid.NameEmp)
 
         ' Direc is replaced by the configured company folder, so every later ini read uses the new
         ' folder.
@@ -61,7 +61,7 @@ Partial Public Class PrinciPal
 
             FoundEmp(Z_Droid.Direc, Empresas)
 
-            Carga_DAtos_del_IVA()
+            Carga_Datos_del_IVA()
             Z_Droid.ModuloEXE_operation = Val(INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "Automatic", ""))
 
             fechahistoricoparatraspasar = _FechaLimiteHistorico(INI.LeeINI(Z_Droid.Direc & "\LKdroid.ini", "Droid", "MovingHistory", ""))
@@ -106,7 +106,7 @@ Partial Public Class PrinciPal
         Dim Frm As New FrConfig
         Frm.ShowDialog()
         Frm = Nothing
-        Configuracion_GENeral()
+        Configuracion_General()
     End Sub
 
     ''' <summary>
@@ -151,7 +151,7 @@ Partial Public Class PrinciPal
         Dim I As Integer
 
 
-        Z_Droid.THeEnd = 0
+        Z_Droid.TheEnd = 0
 
         Barra.Visible = True
 
@@ -190,7 +190,7 @@ Partial Public Class PrinciPal
 
         For I = 0 To UBound(EmpTrs)
             If Val(EmpTrs(I)) > 0 Then
-                Z_Droid.THeEnd = 0
+                Z_Droid.TheEnd = 0
 
                 Z_Droid.Direc = FolderEmp
                 Z_Droid.Comun = EmpTrs(I)
@@ -198,14 +198,14 @@ Partial Public Class PrinciPal
 
                 ' TraspasarFTP and CargaFicheroFTP rebuild this same file name, so all three must
                 ' stay in step.
-                Z_Droid.PaTH = CarpetaEnvio & "\" & Z_Droid.NumberReg & "_" & ComunSQL
-                CommandStringQLite = "Data Source=" & Z_Droid.PaTH & ";Version=3;"
+                Z_Droid.Path = CarpetaEnvio & "\" & Z_Droid.NumberReg & "_" & ComunSQL
+                CommandStringQLite = "Data Source=" & Z_Droid.Path & ";Version=3;"
 
                 If TipoSincro = 0 Then
                     Call CrearBaseDD()
                     ' A -1 from CrearBaseDD aborts the whole run, including the FTP steps.
-                    If Z_Droid.THeEnd = -1 Then
-                        Z_Droid.THeEnd = 0
+                    If Z_Droid.TheEnd = -1 Then
+                        Z_Droid.TheEnd = 0
                         BeginTraspaso = False
                         Exit Sub
                     End If
@@ -219,9 +219,9 @@ Partial Public Class PrinciPal
         Next I
 
 
-        ' The FTP steps run only while no step has set THeEnd to a non-zero value. When TipoSincro
+        ' The FTP steps run only while no step has set TheEnd to a non-zero value. When TipoSincro
         ' is not 0, no databases are built or uploaded, and orders are still downloaded.
-        If Z_Droid.THeEnd = 0 Then
+        If Z_Droid.TheEnd = 0 Then
             If Not TestDirectorioFTP() Then
                 CreaDirectorioFTP()
             End If
@@ -231,10 +231,10 @@ Partial Public Class PrinciPal
 
         If TipoSincro = 0 Then Call ModifSql()
 
-        If Z_Droid.THeEnd = 0 Then
+        If Z_Droid.TheEnd = 0 Then
             ImgProg.Visible = False
             Barra.Visible = False
-            StatusLabel.Text = "¡¡¡Proceso finalizado!!!" & vbCrLf & "Base de datos en " & Z_Droid.PaTH
+            StatusLabel.Text = "¡¡¡Proceso finalizado!!!" & vbCrLf & "Base de datos en " & Z_Droid.Path
 
             If Not SinComentario Then
                 MsgBox("¡¡¡ PROCESO FINALIZADO CON EXITO!!!", MsgBoxStyle.Information)
@@ -261,7 +261,7 @@ Partial Public Class PrinciPal
         End If
 
     End Sub
-    Private Sub BotSincroniZar_Click(sender As Object, e As EventArgs)
+    Private Sub BotSincronizar_Click(sender As Object, e As EventArgs)
 
         ' The timer is off during a manual run, because DoEvents inside the transfer could
         ' otherwise let a tick start a second run.
@@ -396,14 +396,14 @@ Partial Public Class PrinciPal
 
         If Trim(CarpetaEnvio) < " " Then
             MsgBox("No puede continuar porque no ha asignado una carpeta donde almacenar las bases de datos para la tablet . 1002. Revise su configuración", MsgBoxStyle.Information)
-            Z_Droid.THeEnd = -1
+            Z_Droid.TheEnd = -1
             Exit Sub
         End If
 
 
         If Dir(CarpetaEnvio, vbDirectory) = "" Then
             MsgBox("No puede continuar porque no es reconocible esta carpeta o directorio para almacenar los datos. Inc.1003. Revise su configuración", MsgBoxStyle.Information)
-            Z_Droid.THeEnd = -1
+            Z_Droid.TheEnd = -1
             Exit Sub
         End If
 
@@ -416,16 +416,16 @@ Partial Public Class PrinciPal
 
         For I = 0 To UBound(EmpTrs)
             If Val(EmpTrs(I)) > 0 Then
-                Z_Droid.THeEnd = 0
+                Z_Droid.TheEnd = 0
 
                 Z_Droid.Comun = EmpTrs(I)
                 ComunSQL = EmpTrs(I)
 
-                Z_Droid.PaTH = CarpetaEnvio & "\" & Z_Droid.NumberReg & "_" & ComunSQL
-                CommandStringQLite = "Data Source=" & Z_Droid.PaTH & ";Version=3;"
+                Z_Droid.Path = CarpetaEnvio & "\" & Z_Droid.NumberReg & "_" & ComunSQL
+                CommandStringQLite = "Data Source=" & Z_Droid.Path & ";Version=3;"
 
-                If Not Dir(Z_Droid.PaTH, vbArchive) = "" Then
-                    Call CargaFicheroFTP(Z_Droid.PaTH)
+                If Not Dir(Z_Droid.Path, vbArchive) = "" Then
+                    Call CargaFicheroFTP(Z_Droid.Path)
                 End If
             End If
 
@@ -761,7 +761,7 @@ Partial Public Class PrinciPal
 
     End Sub
 
-    Private Sub TiMerT_Tick(sender As Object, e As EventArgs) Handles ClockTimer.Tick
+    Private Sub ClockTimer_Tick(sender As Object, e As EventArgs) Handles ClockTimer.Tick
         Dim RVal As Integer
 
 

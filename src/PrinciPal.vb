@@ -66,7 +66,7 @@ Partial Public Class PrinciPal
     End Sub
 
     Private Sub Principal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Configuracion_GENeral()
+        Configuracion_General()
 
 
     End Sub
@@ -80,27 +80,27 @@ Partial Public Class PrinciPal
 
 
         ' Dir returns "" when nothing matches, so Kill is only attempted when the file is present.
-        If Not Dir(Z_Droid.PaTH, vbArchive) = "" Then
+        If Not Dir(Z_Droid.Path, vbArchive) = "" Then
             ' Clears any earlier error, so the check after Kill sees only the result of Kill.
             Err.Number = 0
             ' From here to the end of the method, errors raise no exception, including any from
             ' Open or Close.
             On Error Resume Next
-            Kill(Z_Droid.PaTH)
+            Kill(Z_Droid.Path)
             If Err.Number <> 0 Then
                 ' The message is only shown when BeginTraspaso is False; otherwise the failure is
-                ' silent and callers must read Z_Droid.THeEnd.
+                ' silent and callers must read Z_Droid.TheEnd.
                 If BeginTraspaso = False Then
                     MsgBox("No se puede ejecutar la aplicación de envio. Detenida en procedimiento de eliminación exportación", MsgBoxStyle.Critical)
                 End If
                 ' -1 marks that the old file could not be removed. The method exits without
                 ' creating a new one.
-                Z_Droid.THeEnd = -1
+                Z_Droid.TheEnd = -1
                 Exit Sub
             End If
         End If
         ' Version=3 selects the SQLite 3 file format, which Android reads.
-        NewQLite.ConnectionString = "Data Source=" + Z_Droid.PaTH + ";Version=3;"
+        NewQLite.ConnectionString = "Data Source=" + Z_Droid.Path + ";Version=3;"
         NewQLite.Open()
 
 
@@ -121,8 +121,8 @@ Partial Public Class PrinciPal
         Dim Elcomando As SQLite.SQLiteCommand
         Dim Tabla As String, SQLere As String
 
-        ' Uses the same path as CrearBaseDD, so both must run with the same Z_Droid.PaTH.
-        NewQLite.ConnectionString = "Data Source=" + Z_Droid.PaTH + ";Version=3;"
+        ' Uses the same path as CrearBaseDD, so both must run with the same Z_Droid.Path.
+        NewQLite.ConnectionString = "Data Source=" + Z_Droid.Path + ";Version=3;"
         NewQLite.Open()
         '===========================================================================================
         Tabla = "android_metadata"

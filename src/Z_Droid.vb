@@ -7,15 +7,15 @@ Namespace Estado
     ''' configured folders and the database being built.
     ''' </summary>
     Module Z_Droid
-        Public PaTH As String = ""
+        Public Path As String = ""
         Public Direc As String = ""
         Public DirExe As String = ""
         Public Comun As String = ""
-        Public NameEMp As String = ""
+        Public NameEmp As String = ""
         Public direcDroid As String = ""
         Public NumberReg As String = ""
         Public ModuloEXE_operation As String = ""
-        Public THeEnd As Integer
+        Public TheEnd As Integer
 
         ''' <summary>The number a field's text holds, 0 when it holds none.</summary>
         Public Function DatNumeric(texto As String) As Double

@@ -5,7 +5,7 @@ Public Class RelojYSalidaTests
 
     Private Shared Sub Tic(ventana As PrinciPal, veces As Integer)
         For vez = 1 To veces
-            Llama(ventana, "TiMerT_Tick")
+            Llama(ventana, "ClockTimer_Tick")
         Next
     End Sub
 
