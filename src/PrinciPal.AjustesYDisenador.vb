@@ -22,25 +22,12 @@ Partial Public Class PrinciPal
 #Region "SubIVA"
     Public Sub Carga_Datos_del_IVA() '23/10/2018
         Dim Direccion As String = Direc & "\IVADAT.CON"
-        Dim g As String
-        Dim fd As New Single
-        Dim porc As Single
-        fd = 0
-        Dim contador As Single
-        contador = 0
-        Dim datos As Single
-        datos = 0
         Dim Valores(0) As String
 
-        Dim Archi As Short = FreeFile()
-        g = Direccion
         Dim objReader As New System.IO.StreamReader(Direccion)
         Dim sLine As String = ""
-        Dim reg As Long
         Dim arrText As New ArrayList()
         Dim FechaLimitH As String
-        Dim a As Integer
-        Dim b As Integer
 
         ' Today as yymmdd, e.g. 7 March 2024 gives "240307".
         FechaLimitH = Microsoft.VisualBasic.Right(DateTime.Now.Year, 2) & Format(DateTime.Now.Month, "00") & Format(DateTime.Now.Day, "00")
@@ -54,7 +41,6 @@ Partial Public Class PrinciPal
 
         objReader.Close()
         For Each sLine In arrText
-            ReDim Valores(0)
             Valores = Split(sLine, vbTab)
 
             'la 6 y la 7 son las fechas
@@ -97,14 +83,14 @@ Partial Public Class PrinciPal
     Sub BuscarEjercicioAnterior()
 
 
-        Dim ArchivosTmp As New cIniArray
+        Dim INI As New cIniArray
         Dim Ruta As String
 
 
-        If Trim(ArchivosTmp.LeeINI(Direc + "\ges00net" & Comun & ".ini", "General", "Activar Ejercicios", "")) > " " Then
-            If Trim(ArchivosTmp.LeeINI(Direc + "\ges00net" & Comun & ".ini", "General", "year1", "")) > " " Then
+        If Trim(INI.LeeINI(Direc + "\ges00net" & Comun & ".ini", "General", "Activar Ejercicios", "")) > " " Then
+            If Trim(INI.LeeINI(Direc + "\ges00net" & Comun & ".ini", "General", "year1", "")) > " " Then
 
-                Ruta = ArchivosTmp.LeeINI(Direc + "\ges00net" & Comun & ".ini", "General", "year1", "")
+                Ruta = INI.LeeINI(Direc + "\ges00net" & Comun & ".ini", "General", "year1", "")
                 ' year1 holds "number|folder", e.g. "5|C:\Datos\" gives "05" and "C:\Datos\". A
                 ' value without "|" gives Mid a length of -1 and raises an error.
                 FolderYear(1) = Format(Val(Mid(Ruta, 1, InStr(Ruta, "|") - 1)), "00")
@@ -250,11 +236,9 @@ Partial Public Class PrinciPal
         If InStr(LCase(FiltrostoSend), LCase(ficherofiltro) & ";", CompareMethod.Binary) = False Then Return False
 
 
-        Dim ArchivosTmp As String = FiltrostoSend
-
         Dim datosEnLista() As String
 
-        datosEnLista = Split(ArchivosTmp, ";")
+        datosEnLista = Split(FiltrostoSend, ";")
 
         'list add
 

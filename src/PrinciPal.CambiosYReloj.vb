@@ -11,8 +11,6 @@ Partial Public Class PrinciPal
     ''' cargae un registro de cliente en la base de bdatos desde Ges10
     ''' </summary>
     Public Sub X_Addcli(ByVal NumEmp As String, ByVal CodCli As String)
-        Dim z As New cIniArray
-
         Dim Elsql As String
         _customerFile.OpenFile(Z_Droid.Direc & "\ges10" & NumEmp & ".nsd", Z_Droid.Direc)
         _customerFile.Filter("")
@@ -38,11 +36,7 @@ Partial Public Class PrinciPal
     End Sub
 
     Public Sub X_AddArtic(ByVal NumEmp As String, ByVal CodArtic As String)
-        Dim z As New cIniArray
-
         Dim Elsql As String
-        Dim CodArtico As String = ""
-        CodArtico = Microsoft.VisualBasic.Left(CodArtic, 20)
         ArtiC.OpenFile(Z_Droid.Direc & "\artic" & NumEmp & ".nsd", Z_Droid.Direc)
         _stockFile.OpenFile(Z_Droid.Direc & "\aralm" & NumEmp & ".nsd", Z_Droid.Direc)
         _articlePriceFile.OpenFile(Z_Droid.Direc & "\arpvp" & NumEmp & ".nsd", Z_Droid.Direc)
@@ -186,13 +180,13 @@ Partial Public Class PrinciPal
     ''' case-sensitively under the default Option Compare Binary.
     ''' </summary>
     Public Function IFOpenMyExe() As Boolean
-        Dim Theu As Boolean = False
+        Dim Abierto As Boolean = False
         Dim theProc As Process
         For Each theProc In System.Diagnostics.Process.GetProcesses()
             If Not (theProc Is Nothing) Then
                 ' A process that ends while the list is read has no name left to read.
                 Try
-                    If theProc.ProcessName = "BelriRo" Then Theu = True
+                    If theProc.ProcessName = "BelriRo" Then Abierto = True
                 Catch ex As InvalidOperationException
                 End Try
 
@@ -200,7 +194,7 @@ Partial Public Class PrinciPal
 
         Next theProc
 
-        IFOpenMyExe = Theu
+        IFOpenMyExe = Abierto
     End Function
 
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
@@ -220,25 +214,20 @@ Partial Public Class PrinciPal
     ''' Returns True only when both the day check and the hour check pass.
     ''' </summary>
     Public Function TestOkSinC() As Boolean
-        Dim Bok1 As Boolean
-        Dim Bok2 As Boolean
-        Dim Retorno As Boolean = False
+        Dim DiaOk As Boolean
+        Dim HoraOk As Boolean
 
         ' A "8" anywhere in DiasToSinC passes the day check.
-        If InStr(DiasToSinC, "8") Then Bok1 = True
+        If InStr(DiasToSinC, "8") Then DiaOk = True
         ' The settings number the days from Monday 1 to Sunday 7, as Weekday does counting from
         ' Monday; today's number is searched for inside DiasToSinC.
-        If InStr(DiasToSinC, Weekday(DateTime.Today, FirstDayOfWeek.Monday)) Then Bok1 = True
+        If InStr(DiasToSinC, Weekday(DateTime.Today, FirstDayOfWeek.Monday)) Then DiaOk = True
 
         ' Hour and minute are zero-padded and compared as text; at 9:05 the text is "09:05",
         ' compared character by character with DHoraToSinc and HHoraToSinC, such as "08:00 ".
-        If Format(TimeOfDay.Hour, "00") & ":" & Format(TimeOfDay.Minute, "00") >= DHoraToSinc And Format(TimeOfDay.Hour, "00") & ":" & Format(TimeOfDay.Minute, "00") <= HHoraToSinC Then Bok2 = True
+        If Format(TimeOfDay.Hour, "00") & ":" & Format(TimeOfDay.Minute, "00") >= DHoraToSinc And Format(TimeOfDay.Hour, "00") & ":" & Format(TimeOfDay.Minute, "00") <= HHoraToSinC Then HoraOk = True
 
-        If Not (Bok1 And Bok2) Then
-        Else
-            Retorno = True
-        End If
-        TestOkSinC = Retorno
+        TestOkSinC = DiaOk And HoraOk
     End Function
 
     ''' <summary>
@@ -246,34 +235,23 @@ Partial Public Class PrinciPal
     ''' removes that value if it exists.
     ''' </summary>
     Public Sub IniciaWithWindows(ByVal Bcrear As Boolean)
-        Dim replaysInStartup As Boolean = True
-        Dim NameApps As String = System.Windows.Forms.Application.ProductName.ToString
-        Dim Mensa1 As String = ""
+        Dim NameApps As String = System.Windows.Forms.Application.ProductName
 
         Try
             'Creamos un registry key en la dirección: CurrentUser a través de Registry para poder escribir en el registro.
 
-            Dim SubKey1 As RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", RegistryKeyPermissionCheck.ReadWriteSubTree)
             'rkApp  es el rama usada para hacer comparaciones
-            Dim rkApps As RegistryKey = SubKey1
-
-            rkApps.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
-
+            Dim rkApps As RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", RegistryKeyPermissionCheck.ReadWriteSubTree)
 
             Select Case Bcrear
                 Case False
                     ' The "" default keeps a missing value from returning Nothing before ToString.
                     If rkApps.GetValue(NameApps, "").ToString <> "" Then
                         rkApps.DeleteValue(NameApps)
-                        Mensa1 = "Ok .. clave eliminada"
-                    Else
-                        Mensa1 = "No se eliminó , por que el programa no iniciaba con windows"
                     End If
 
                 Case True
-                    If replaysInStartup Then
-                        rkApps.SetValue(NameApps, System.Windows.Forms.Application.ExecutablePath.ToString)
-                    End If
+                    rkApps.SetValue(NameApps, System.Windows.Forms.Application.ExecutablePath)
             End Select
 
             rkApps.Close()
@@ -281,7 +259,6 @@ Partial Public Class PrinciPal
 
         Catch ex As Exception
             ' Registry errors are caught here and do not propagate to the caller.
-            Mensa1 = ex.Message.ToString
         End Try
 
     End Sub

@@ -809,7 +809,6 @@ Partial Public Class PrinciPal
 
     End Sub
     Sub X_AddApunte(NumEMp As String, CodArtic As String)
-        Dim INI As New cIniArray
         Dim SQlstmnt As String
 
 
