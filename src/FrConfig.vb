@@ -47,14 +47,14 @@ Public Class FrConfig
         ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "FolderSend", ClFolder.Text)
         ModIni.GrabaINI(ClFolderEmp.Text & "\LKdroid.ini", "Droid", "Automatic", Ch_Auto.CheckState)
 
-        If Ch_dia1.CheckState = 1 Then Cldias = Cldias & "1"
-        If Ch_Dia2.CheckState = 1 Then Cldias = Cldias & "2"
-        If Ch_Dia3.CheckState = 1 Then Cldias = Cldias & "3"
-        If Ch_Dia4.CheckState = 1 Then Cldias = Cldias & "4"
-        If Ch_Dia5.CheckState = 1 Then Cldias = Cldias & "5"
-        If Ch_Dia6.CheckState = 1 Then Cldias = Cldias & "6"
-        If Ch_Dia7.CheckState = 1 Then Cldias = Cldias & "7"
-        If Ch_Dia8.CheckState = 1 Then Cldias = Cldias & "8"
+        If Ch_dia1.CheckState = CheckState.Checked Then Cldias = Cldias & "1"
+        If Ch_Dia2.CheckState = CheckState.Checked Then Cldias = Cldias & "2"
+        If Ch_Dia3.CheckState = CheckState.Checked Then Cldias = Cldias & "3"
+        If Ch_Dia4.CheckState = CheckState.Checked Then Cldias = Cldias & "4"
+        If Ch_Dia5.CheckState = CheckState.Checked Then Cldias = Cldias & "5"
+        If Ch_Dia6.CheckState = CheckState.Checked Then Cldias = Cldias & "6"
+        If Ch_Dia7.CheckState = CheckState.Checked Then Cldias = Cldias & "7"
+        If Ch_Dia8.CheckState = CheckState.Checked Then Cldias = Cldias & "8"
         ClPvPa = ""
 
         For IContador = 0 To List_PvP.CheckedItems.Count - 1
@@ -209,7 +209,7 @@ Public Class FrConfig
     End Sub
 
     Private Sub Ch_Auto_CheckedChanged(sender As Object, e As EventArgs) Handles Ch_Auto.CheckedChanged
-        If Ch_Auto.CheckState = 1 Then
+        If Ch_Auto.CheckState = CheckState.Checked Then
             FrDias.Visible = True
         Else
             FrDias.Visible = False
