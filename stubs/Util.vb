@@ -6,18 +6,18 @@ Namespace NSGUTIL
         ''' <summary>
         ''' Stands in for the ERP telling which company it has open: Direc stays when it names an
         ''' existing folder, else the current directory; DirExe is the program's folder; Comun and
-        ''' NameEMp are the code and first line of the first total&lt;NN&gt;.gnt in Direc.
+        ''' NameEmp are the code and first line of the first total&lt;NN&gt;.gnt in Direc.
         ''' </summary>
-        Public Sub LocalizaEMpresa(owner As Object, ByRef Direc As String, ByRef DirExe As String, ByRef Comun As String, ByRef NameEMp As String)
+        Public Sub LocalizaEMpresa(owner As Object, ByRef Direc As String, ByRef DirExe As String, ByRef Comun As String, ByRef NameEmp As String)
             If String.IsNullOrEmpty(Direc) OrElse Not Directory.Exists(Direc) Then Direc = Directory.GetCurrentDirectory()
             DirExe = AppDomain.CurrentDomain.BaseDirectory
             Comun = ""
-            NameEMp = ""
+            NameEmp = ""
             For code = 1 To 99
                 Dim company = Path.Combine(Direc, "total" & Format(code, "00") & ".gnt")
                 If File.Exists(company) Then
                     Comun = Format(code, "00")
-                    NameEMp = Trim(If(File.ReadLines(company).FirstOrDefault(), ""))
+                    NameEmp = Trim(If(File.ReadLines(company).FirstOrDefault(), ""))
                     Exit For
                 End If
             Next

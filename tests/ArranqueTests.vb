@@ -1,4 +1,4 @@
-''' <summary>Job 1: the main window's load reads the company's settings.</summary>
+''' <summary>The main window's load reads the company's settings.</summary>
 Public Class ArranqueTests
 
     <Fact>

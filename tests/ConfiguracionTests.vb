@@ -1,4 +1,4 @@
-''' <summary>Job 2: the settings dialog saves what the main window then reads.</summary>
+''' <summary>The settings dialog saves what the main window then reads.</summary>
 Public Class ConfiguracionTests
 
     <Fact>

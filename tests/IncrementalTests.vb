@@ -1,4 +1,4 @@
-''' <summary>Job 5: the ERP's change log applied to the database built before.</summary>
+''' <summary>The incremental sync: the ERP's change log applied to the database built before.</summary>
 Public Class IncrementalTests
 
     <Fact>

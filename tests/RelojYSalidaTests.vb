@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-''' <summary>Jobs 6 and 7: the clock's automatic sync, the tray and Salir.</summary>
+''' <summary>The clock's automatic sync, the tray and Salir.</summary>
 Public Class RelojYSalidaTests
 
     Private Shared Sub Tic(ventana As PrinciPal, veces As Integer)

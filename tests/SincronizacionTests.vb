@@ -1,6 +1,6 @@
 Imports System.Globalization
 
-''' <summary>Jobs 3 and 4: the full sync and the orders-only sync, through the real FTP server.</summary>
+''' <summary>The full sync and the orders-only sync, through the real FTP server.</summary>
 Public Class SincronizacionTests
 
     <Fact>
