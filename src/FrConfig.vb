@@ -217,9 +217,9 @@ Public Class FrConfig
     End Sub
 
     Private Sub botFoldEmp_Click(sender As Object, e As EventArgs) Handles botFoldEmp.Click
-        Dim ehproceso As New FolderBrowserDialog
-        If ehproceso.ShowDialog() <> DialogResult.OK Then Exit Sub
-        ClFolderEmp.Text = ehproceso.SelectedPath
+        Dim dialogo As New FolderBrowserDialog
+        If dialogo.ShowDialog() <> DialogResult.OK Then Exit Sub
+        ClFolderEmp.Text = dialogo.SelectedPath
         Call FoundEmp()
     End Sub
     Private Sub FrConfig_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -27,10 +27,10 @@ Partial Public Class PrinciPal
         Dim objReader As New System.IO.StreamReader(Direccion)
         Dim sLine As String = ""
         Dim arrText As New ArrayList()
-        Dim FechaLimitH As String
+        Dim Hoy As String
 
         ' Today as yymmdd, e.g. 7 March 2024 gives "240307".
-        FechaLimitH = Microsoft.VisualBasic.Right(DateTime.Now.Year, 2) & Format(DateTime.Now.Month, "00") & Format(DateTime.Now.Day, "00")
+        Hoy = Microsoft.VisualBasic.Right(DateTime.Now.Year, 2) & Format(DateTime.Now.Month, "00") & Format(DateTime.Now.Day, "00")
 
         Do
             sLine = objReader.ReadLine()
@@ -56,18 +56,18 @@ Partial Public Class PrinciPal
             If Trim(Ffecha1) > " " Then
                 Ffecha1 = CFECHAChange(Valores(5))
             Else
-                Ffecha1 = FechaLimitH
+                Ffecha1 = Hoy
             End If
             If Trim(Ffecha2) > " " Then
                 Ffecha2 = CFECHAChange(Valores(6))
             Else
-                Ffecha2 = FechaLimitH
+                Ffecha2 = Hoy
             End If
 
             ' Dates are compared as strings, which orders them only while both sides use the same
             ' fixed-width yymmdd layout. A later line in force for the same code overwrites an
             ' earlier one.
-            If FechaLimitH >= Ffecha1 And FechaLimitH <= Ffecha2 Then
+            If Hoy >= Ffecha1 And Hoy <= Ffecha2 Then
                 ' Column 0 is the VAT code used as the row index; column 3 is stored in column 2.
                 _vatTable(Val(Valores(0)), 2) = Valores(3)
             End If
@@ -142,7 +142,7 @@ Partial Public Class PrinciPal
 
         Dim Meses As Double
         Dim lastMonth As Date
-        Dim can As Date
+        Dim Ahora As Date
         Dim Strdat As String
 
         datTmp = Trim(LCase(datolimite))
@@ -158,8 +158,8 @@ Partial Public Class PrinciPal
         ' Example: "3" on 31 May 2024 gives 29 February 2024, as AddMonths clamps the day to the
         ' month end, so "29-02-24". Non-numeric input gives Val 0, which is today.
         Meses = -Val(datolimite)
-        can = DateTime.Now
-        lastMonth = can.AddMonths(Meses)
+        Ahora = DateTime.Now
+        lastMonth = Ahora.AddMonths(Meses)
         Strdat = Format(lastMonth.Day, "00") & "-" & Format(lastMonth.Month, "00") & "-" & lastMonth.Year.ToString.Substring(2)
 
         _FechaLimiteHistorico = Strdat

@@ -717,16 +717,16 @@ Partial Public Class PrinciPal
         Dim PathEmp As String
         Dim fil As System.IO.StreamReader
 
-        Dim XStringN As String
+        Dim Codigo As String
 
         Dim Y As Integer = 0
 
         Y = 1
 
         Do
-            XStringN = Trim(Format(Y, "00"))
-            If InStr(empresasAct, XStringN) Then
-                PathEmp = CarpetaEmpresa & "\total" & XStringN & ".gnt"
+            Codigo = Trim(Format(Y, "00"))
+            If InStr(empresasAct, Codigo) Then
+                PathEmp = CarpetaEmpresa & "\total" & Codigo & ".gnt"
                 If Dir(PathEmp, vbArchive) <> "" Then
 
                     fil = New System.IO.StreamReader(PathEmp)
